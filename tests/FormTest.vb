@@ -28,6 +28,7 @@ Public MustInherit Class FormTest
         For Each f As Form In forms
             f.Dispose()
         Next
+        Application.DoEvents()
         Registry.CurrentUser.DeleteSubKeyTree(KeyName, False)
         If saved IsNot Nothing Then
             Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(KeyName)
