@@ -73,7 +73,7 @@ Public Class Form1
             Dim h As Int32 = 464
             Dim imagew As Int32
             Dim imageh As Int32
-            bmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName)
+            bmap = New Bitmap(FileListBox1.Path & IO.Path.DirectorySeparatorChar & FileListBox1.FileName)
             If bmap.Width > w And bmap.Height < h Then
                 factor = w / bmap.Width
                 imagew = w
@@ -87,7 +87,7 @@ Public Class Form1
                     factor = w / bmap.Width
                     imagew = w
                     imageh = factor * bmap.Height
-                ElseIf bmap.Width < bmap.Height Then
+                Else
                     factor = h / bmap.Height
                     imageh = h
                     imagew = bmap.Width * factor
@@ -149,7 +149,7 @@ Public Class Form1
             cropX = cropX / (factor)
             cropY = cropY / (factor)
             Dim obmap As Bitmap
-            Dim bmap As Bitmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName, True)
+            Dim bmap As Bitmap = New Bitmap(FileListBox1.Path & IO.Path.DirectorySeparatorChar & FileListBox1.FileName, True)
             Dim imagew As Int32
             Dim imageh As Int32
 
@@ -171,11 +171,11 @@ Public Class Form1
                     If Text1.Text = "" Then d = curdir Else d = Text1.Text
                     ' Tries name_cropped.ext first, then name_cropped0.ext, name_cropped1.ext and
                     ' so on, so an earlier output is never overwritten.
-                    di = d + "\" + fn + "_cropped." + c3.Text.ToLower
+                    di = d + IO.Path.DirectorySeparatorChar + fn + "_cropped." + c3.Text.ToLower
                     Dim imagex As New IO.FileInfo(di)
                     Dim c As Int32 = 0
                     While imagex.Exists
-                        di = d + "\" + fn + "_cropped" + c.ToString + "." + c3.Text.ToLower
+                        di = d + IO.Path.DirectorySeparatorChar + fn + "_cropped" + c.ToString + "." + c3.Text.ToLower
                         imagex = New IO.FileInfo(di)
                         c = c + 1
                     End While
@@ -218,7 +218,7 @@ Public Class Form1
                             Dim factor As Double = w / obmap.Width
                             imagew = w
                             imageh = factor * obmap.Height
-                        ElseIf obmap.Width < obmap.Height Then
+                        Else
                             Dim factor As Double = h / obmap.Height
                             imageh = h
                             imagew = obmap.Width * factor
@@ -398,7 +398,7 @@ Public Class Form1
             Dim obmap As Bitmap
             ' Recrops from the source file using the values kept from the preview drag, then saves
             ' the same way as the direct path.
-            Dim bmap As Bitmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName)
+            Dim bmap As Bitmap = New Bitmap(FileListBox1.Path & IO.Path.DirectorySeparatorChar & FileListBox1.FileName)
             Dim rect As New Rectangle(cropX, cropY, cropWidth, cropHeight)
             Dim inpic As New Bitmap(bmap, bmap.Width, bmap.Height)
             obmap = New Bitmap(Me.cropWidth, Me.cropHeight)
@@ -409,11 +409,11 @@ Public Class Form1
             Dim d As String
             Dim di As String
             If Text1.Text = "" Then d = curdir Else d = Text1.Text
-            di = d + "\" + fn + "_cropped." + c3.Text.ToLower
+            di = d + IO.Path.DirectorySeparatorChar + fn + "_cropped." + c3.Text.ToLower
             Dim imagex As New IO.FileInfo(di)
             Dim c As Int32 = 0
             While imagex.Exists
-                di = d + "\" + fn + "_cropped" + c.ToString + "." + c3.Text.ToLower
+                di = d + IO.Path.DirectorySeparatorChar + fn + "_cropped" + c.ToString + "." + c3.Text.ToLower
                 imagex = New IO.FileInfo(di)
                 c = c + 1
             End While

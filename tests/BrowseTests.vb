@@ -14,32 +14,34 @@ Public Class BrowseTests
         Dim form As Form1 = ShowForm(Temp)
         form.DirListBox1.SelectedIndex = form.DirListBox1.Items.Cast(Of String)().ToList().FindIndex(Function(i) i.Trim() = "pics")
 
-        Assert.Empty(AnswerBoxes(Sub() DoubleClick(form.DirListBox1)))
+        DoubleClick(form.DirListBox1)
+
+        Assert.Empty(Boxes)
         Assert.Equal(pics, form.FileListBox1.Path)
         Assert.Equal({"a.png", "b.JPG"}, form.FileListBox1.Items.Cast(Of String)())
         Assert.Equal(pics, GetType(Form1).GetField("curdir", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form))
 
         Directory.Delete(pics, True)
-        Dim boxes As List(Of String) = AnswerBoxes(Sub() DoubleClick(form.DirListBox1))
+        DoubleClick(form.DirListBox1)
 
-        Assert.StartsWith("Photo Cutter: ", Assert.Single(boxes))
-        Assert.Contains(pics, boxes(0))
+        Assert.StartsWith("Photo Cutter: ", Assert.Single(Boxes))
+        Assert.Contains(pics, Boxes(0))
     End Sub
 
     <Fact>
     Public Sub BrowseAcceptsOnlyAWritableFolder()
         Dim form As Form1 = ShowForm(Temp)
         form.folder.SelectedPath = Temp
-        AnswerBoxes(Sub() form.Button1.PerformClick())
+        form.Button1.PerformClick()
 
         Assert.Equal(Temp, form.Text1.Text)
         Assert.Empty(Directory.GetFiles(Temp))
 
         form.folder.SelectedPath = "/proc"
-        Dim boxes As List(Of String) = AnswerBoxes(Sub() form.Button1.PerformClick())
+        form.Button1.PerformClick()
 
         Assert.Equal(Temp, form.Text1.Text)
-        Assert.Equal("Photo Cutter: Write access to selected folder is denied. Please select another one.", boxes.Last())
+        Assert.Equal("Photo Cutter: Write access to selected folder is denied. Please select another one.", Boxes.Last())
     End Sub
 
     Private Shared Sub DoubleClick(ByVal list As ListBox)

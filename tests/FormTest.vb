@@ -2,7 +2,7 @@
 
 ''' <summary>
 ''' Base of the tests: keeps the developer's HKCU\Software\Photo Cutter as it was, writes the
-''' settings Form1_Load reads, shows Form1 and answers its modal boxes.
+''' settings Form1_Load reads, shows Form1 and answers the modal boxes that it opens.
 ''' </summary>
 Public MustInherit Class FormTest
     Implements IDisposable
@@ -10,7 +10,10 @@ Public MustInherit Class FormTest
     Private Const KeyName As String = "Software\Photo Cutter"
     Private saved As Dictionary(Of String, Object)
     Private forms As New List(Of Form)
+    Private answered As New List(Of Form)
+    Private answer As Timer
     Protected ReadOnly Temp As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Protected ReadOnly Boxes As New List(Of String)
 
     Public Sub New()
         Directory.CreateDirectory(Temp)
@@ -25,6 +28,7 @@ Public MustInherit Class FormTest
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If answer IsNot Nothing Then answer.Dispose()
         For Each f As Form In forms
             f.Dispose()
         Next
@@ -49,6 +53,10 @@ Public MustInherit Class FormTest
         key.SetValue("folder", folder)
         key.SetValue("p", preview)
         key.Close()
+        ' Started on the test's own thread, whose message loop runs the timer.
+        answer = New Timer With {.Interval = 100}
+        AddHandler answer.Tick, AddressOf AnswerBoxes
+        answer.Start()
         Dim form As New Form1()
         forms.Add(form)
         form.Show()
@@ -57,28 +65,20 @@ Public MustInherit Class FormTest
     End Function
 
     ''' <summary>
-    ''' Runs the action while a timer presses the default button of each modal box that it opens.
-    ''' Returns each box's caption and message.
+    ''' Presses the default button of each modal box that opens, until it closes, and keeps its
+    ''' caption and message in Boxes.
     ''' </summary>
-    Protected Function AnswerBoxes(ByVal action As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim answered As New List(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms
-                    If Not forms.Contains(f) AndAlso Not answered.Contains(f) AndAlso f.Visible Then
-                        answered.Add(f)
-                        Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                        seen.Add(f.Text & ": " & If(message Is Nothing, "", message.GetValue(f)))
-                        f.AcceptButton.PerformClick()
-                        Exit For
-                    End If
-                Next
-            End Sub
-        timer.Start()
-        action()
-        timer.Dispose()
-        Return seen
-    End Function
+    Private Sub AnswerBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms
+            If Not forms.Contains(f) AndAlso f.Visible Then
+                If Not answered.Contains(f) Then
+                    answered.Add(f)
+                    Dim message = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                    Boxes.Add(f.Text & ": " & If(message Is Nothing, "", message.GetValue(f)))
+                End If
+                f.AcceptButton.PerformClick()
+                Exit For
+            End If
+        Next
+    End Sub
 End Class
