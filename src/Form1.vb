@@ -106,7 +106,9 @@ Public Class Form1
             End While
             p.Width = imagew
             p.Height = imageh
+            Dim shown As Image = p.Image
             p.Image = bmap
+            If shown IsNot Nothing Then shown.Dispose()
             GC.Collect()
         Catch ex As Exception
             MsgBox("Format not supported",, "Photo Cutter")
@@ -162,6 +164,8 @@ Public Class Form1
                     obmap = New Bitmap(Me.cropWidth, Me.cropHeight)
                     Dim objgraphics As Graphics = Graphics.FromImage(obmap)
                     objgraphics.DrawImage(inpic, 0, 0, rect, GraphicsUnit.Pixel)
+                    objgraphics.Dispose()
+                    inpic.Dispose()
                     ' The Pattern only lists files with an extension, so LastIndexOf(".") finds a
                     ' dot here.
                     Dim fn As String = FileListBox1.FileName.Substring(FileListBox1.FileName.LastIndexOf("\") + 1)
@@ -182,13 +186,22 @@ Public Class Form1
 
                     ' These strings must match the c3 items exactly; c3 is a DropDownList holding
                     ' only these seven.
-                    If c3.Text = "Jpg" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Jpeg)
-                    If c3.Text = "Bmp" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Bmp)
-                    If c3.Text = "Gif" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Gif)
-                    If c3.Text = "Tiff" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Tiff)
-                    If c3.Text = "Png" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Png)
-                    If c3.Text = "Emf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Emf)
-                    If c3.Text = "Wmf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Wmf)
+                    Try
+                        If c3.Text = "Jpg" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Jpeg)
+                        If c3.Text = "Bmp" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Bmp)
+                        If c3.Text = "Gif" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Gif)
+                        If c3.Text = "Tiff" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Tiff)
+                        If c3.Text = "Png" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Png)
+                        If c3.Text = "Emf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Emf)
+                        If c3.Text = "Wmf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Wmf)
+                    Catch ex As Exception
+                        ' A failed save keeps the current file, so the crop can be made again.
+                        MsgBox(ex.Message, , "Photo Cutter")
+                        obmap.Dispose()
+                        bmap.Dispose()
+                        Exit Sub
+                    End Try
+                    obmap.Dispose()
 
                 Else
                     Button3.Enabled = True
@@ -200,6 +213,8 @@ Public Class Form1
                     obmap = New Bitmap(Me.cropWidth, Me.cropHeight)
                     Dim objgraphics As Graphics = Graphics.FromImage(obmap)
                     objgraphics.DrawImage(inpic, 0, 0, rect, GraphicsUnit.Pixel)
+                    objgraphics.Dispose()
+                    inpic.Dispose()
 
                     Dim w As Int32 = 688
                     Dim h As Int32 = 464
@@ -285,7 +300,9 @@ Public Class Form1
                 If mouseY > p.Height Then mouseY = p.Height - 5
                 cropWidth = mouseX - cx
                 cropHeight = mouseY - d
-                p.CreateGraphics().DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                Using g As Graphics = p.CreateGraphics()
+                    g.DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                End Using
                 cropWidth = cropWidth / (factor)
                 cropHeight = cropHeight / (factor)
             End If
@@ -389,12 +406,6 @@ Public Class Form1
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Try
-            Button3.Enabled = False
-            Button4.Enabled = False
-            DriveListBox1.Enabled = True
-            DirListBox1.Enabled = True
-            FileListBox1.Enabled = True
-            p.Enabled = True
             Dim obmap As Bitmap
             ' Recrops from the source file using the values kept from the preview drag, then saves
             ' the same way as the direct path.
@@ -404,6 +415,8 @@ Public Class Form1
             obmap = New Bitmap(Me.cropWidth, Me.cropHeight)
             Dim objgraphics As Graphics = Graphics.FromImage(obmap)
             objgraphics.DrawImage(inpic, 0, 0, rect, GraphicsUnit.Pixel)
+            objgraphics.Dispose()
+            inpic.Dispose()
             Dim fn As String = FileListBox1.FileName.Substring(FileListBox1.FileName.LastIndexOf("\") + 1)
             fn = fn.Substring(0, fn.LastIndexOf("."))
             Dim d As String
@@ -425,16 +438,25 @@ Public Class Form1
             If c3.Text = "Png" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Png)
             If c3.Text = "Emf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Emf)
             If c3.Text = "Wmf" Then obmap.Save(di, System.Drawing.Imaging.ImageFormat.Wmf)
+            obmap.Dispose()
+            ' Left in preview until the crop is saved, so a failed save can be tried again.
+            Button3.Enabled = False
+            Button4.Enabled = False
+            DriveListBox1.Enabled = True
+            DirListBox1.Enabled = True
+            FileListBox1.Enabled = True
+            p.Enabled = True
             cropWidth = 0
             cropHeight = 0
             bmap.Dispose()
             GC.Collect()
             FileListBox1.SetSelected(FileListBox1.SelectedIndex + 1, True)
-        Catch ex As Exception
+        Catch ex As ArgumentOutOfRangeException
             ' When the saved file was the last one, selecting the next throws and this wraps back
             ' to the first file.
             FileListBox1.SetSelected(0, True)
-
+        Catch ex As Exception
+            MsgBox(ex.Message, , "Photo Cutter")
         End Try
     End Sub
 
@@ -449,11 +471,11 @@ Public Class Form1
         cropHeight = 0
         Try
             ' Moving forward and back forces SelectedIndexChanged, reloading the current image at
-            ' its fit size. At the last file the +1 throws and the Catch reselects the same index.
+            ' its fit size. At the last file the +1 throws and the Catch reloads it directly.
             FileListBox1.SetSelected(FileListBox1.SelectedIndex + 1, True)
             FileListBox1.SetSelected(FileListBox1.SelectedIndex - 1, True)
         Catch ex As Exception
-            FileListBox1.SetSelected(FileListBox1.SelectedIndex, True)
+            FileListBox1_SelectedIndexChanged(FileListBox1, EventArgs.Empty)
         End Try
     End Sub
 

@@ -46,6 +46,13 @@ Public Class CropTests
 
         Assert.Equal(2, Directory.GetFiles(out).Length)
         Assert.Equal(2, form.FileListBox1.SelectedIndex)
+        Assert.Empty(Boxes)
+
+        Directory.Delete(out, True)
+        Drag(form.p, 2, 2, 20, 15)
+
+        Assert.StartsWith("Photo Cutter: ", Assert.Single(Boxes))
+        Assert.Equal(2, form.FileListBox1.SelectedIndex)
     End Sub
 
     <Fact>
@@ -68,11 +75,24 @@ Public Class CropTests
         Assert.Equal(New Size(1376, 928), form.p.Image.Size)
 
         Drag(form.p, 100, 50, 200, 150)
+        form.Text1.Text = Path.Combine(Temp, "gone")
+        form.Button3.PerformClick()
+
+        Assert.StartsWith("Photo Cutter: ", Assert.Single(Boxes))
+        Assert.True(form.Button3.Enabled)
+        Assert.Equal(0, form.FileListBox1.SelectedIndex)
+
+        form.Text1.Text = ""
         form.Button3.PerformClick()
 
         AssertCrop(Path.Combine(Temp, "a_cropped.png"), Imaging.ImageFormat.Png)
         Assert.True(form.p.Enabled And form.DriveListBox1.Enabled And form.DirListBox1.Enabled And form.FileListBox1.Enabled)
         Assert.Equal(1, form.FileListBox1.SelectedIndex)
+
+        Drag(form.p, 5, 5, 40, 30)
+        form.Button4.PerformClick()
+
+        Assert.Equal(New Size(50, 40), form.p.Image.Size)
     End Sub
 
     <Fact>
