@@ -27,8 +27,8 @@ Public Class Form1
     ''' Top-left corner of the current drag in picture-box pixels, set by p_MouseMove after the
     ''' corners are swapped so this is always the smaller X and Y.
     ''' </summary>
-    Private cx As Int32
-    Private d As Int32
+    Private cornerX As Int32
+    Private cornerY As Int32
     Public cropPen As Pen
     Public cropPenSize As Int32 = 1
     Public cropDashStyle As DashStyle = DashStyle.Dash
@@ -146,8 +146,8 @@ Public Class Form1
             Me.Cursor = System.Windows.Forms.Cursors.Default
             ' Takes the normalized corner from the last p_MouseMove, not the press point, then
             ' converts it to source pixels.
-            cropX = cx
-            cropY = d
+            cropX = cornerX
+            cropY = cornerY
             cropX = cropX / (factor)
             cropY = cropY / (factor)
             Dim obmap As Bitmap
@@ -279,29 +279,29 @@ Public Class Form1
                 Dim mouseX As Int32 = e.X
                 Dim mouseY As Int32 = e.Y
                 Dim a As Int32
-                cx = cropX
-                d = cropY
-                If mouseX < cx Then
-                    a = cx
-                    cx = mouseX
+                cornerX = cropX
+                cornerY = cropY
+                If mouseX < cornerX Then
+                    a = cornerX
+                    cornerX = mouseX
                     mouseX = a
                 End If
-                If mouseY < d Then
-                    a = d
-                    d = mouseY
+                If mouseY < cornerY Then
+                    a = cornerY
+                    cornerY = mouseY
                     mouseY = a
                 End If
-                If cx < 0 Then cx = 0
+                If cornerX < 0 Then cornerX = 0
                 ' Keeps the rectangle inside p. The width and height below are screen pixels for
                 ' drawing, then divided by factor, e.g. factor 0.5 turns a 100-pixel drag into 200
                 ' source pixels.
                 If mouseX > p.Width Then mouseX = p.Width - 5
-                If d < 0 Then d = 0
+                If cornerY < 0 Then cornerY = 0
                 If mouseY > p.Height Then mouseY = p.Height - 5
-                cropWidth = mouseX - cx
-                cropHeight = mouseY - d
+                cropWidth = mouseX - cornerX
+                cropHeight = mouseY - cornerY
                 Using g As Graphics = p.CreateGraphics()
-                    g.DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                    g.DrawRectangle(cropPen, cornerX, cornerY, cropWidth, cropHeight)
                 End Using
                 cropWidth = cropWidth / (factor)
                 cropHeight = cropHeight / (factor)
