@@ -148,8 +148,8 @@ Public Class Form1
             ' converts it to source pixels.
             cropX = cornerX
             cropY = cornerY
-            cropX = cropX / (factor)
-            cropY = cropY / (factor)
+            cropX = cropX / factor
+            cropY = cropY / factor
             Dim obmap As Bitmap
             Dim bmap As Bitmap = New Bitmap(FileListBox1.Path & IO.Path.DirectorySeparatorChar & FileListBox1.FileName, True)
             Dim imagew As Int32
@@ -303,8 +303,8 @@ Public Class Form1
                 Using g As Graphics = p.CreateGraphics()
                     g.DrawRectangle(cropPen, cornerX, cornerY, cropWidth, cropHeight)
                 End Using
-                cropWidth = cropWidth / (factor)
-                cropHeight = cropHeight / (factor)
+                cropWidth = cropWidth / factor
+                cropHeight = cropHeight / factor
             End If
             GC.Collect()
         Catch ex As Exception
