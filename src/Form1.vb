@@ -321,13 +321,13 @@ Public Class Form1
             If folder.SelectedPath <> "" Then
                 Dim f1 As IO.FileStream
                 Try
-                    f1 = IO.File.Create(folder.SelectedPath & "\\vic.vic")
+                    f1 = IO.File.Create(folder.SelectedPath & "\vic.vic")
                 Catch ex As Exception
                     MsgBox("Write access to selected folder is denied. Please select another one.",, "Photo Cutter")
                     Exit Sub
                 End Try
                 f1.Close()
-                IO.File.Delete(folder.SelectedPath & "\\vic.vic")
+                IO.File.Delete(folder.SelectedPath & "\vic.vic")
                 Text1.Text = folder.SelectedPath
             End If
         Catch ex As Exception
