@@ -1,5 +1,5 @@
 ''' <summary>
-''' J2 browse and J7 destination.
+''' Browsing to a folder, and choosing the destination folder.
 ''' </summary>
 Public Class BrowseTests
     Inherits FormTest

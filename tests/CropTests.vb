@@ -1,5 +1,5 @@
 ''' <summary>
-''' J3 load, J4 crop and save, J5 preview and J6 step back, over pictures made in a temporary folder.
+''' Loading, cropping and saving, preview and stepping back, over pictures made in a temporary folder.
 ''' </summary>
 Public Class CropTests
     Inherits FormTest

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J1 start and J10 settings saved.
+''' Starting with the saved settings, and saving them on close.
 ''' </summary>
 Public Class StartAndCloseTests
     Inherits FormTest
